@@ -44,4 +44,14 @@ Namespace My
             End Get
         End Property
     End Class
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.SeqtaSmash.My.MySettings
+            Get
+                Return Global.SeqtaSmash.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
