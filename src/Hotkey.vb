@@ -97,22 +97,7 @@ Public Class Hotkey
             ' Contains is case-sensitive, so the titles must hold "Excel" or "Marks book" exactly
             ' as written.
             If Form1.MyWindow.Contains("Excel") = True Then
-                Form1.TextBox4.Text = "Copying"
-                
-                'send key combo for ctrl+c
-                Keyboard.KeyDown(Keys.ControlKey)
-                Keyboard.KeyDown(Keys.C)
-                ' Control stays held for 200 ms, and the keys are released in reverse order so the
-                ' target sees the chord and not a bare letter.
-                Threading.Thread.Sleep(200)
-                Keyboard.KeyUp(Keys.C)
-                Keyboard.KeyUp(Keys.ControlKey)
-
-                ' The clipboard is read straight after the keystrokes in this same call.
-                Form1.ImportFromClipboard()
-
-                Form1.TextBox4.Text = "Ready"
-                Form1.TextBox4.BackColor = Color.White
+                Form1.CopyEvent()
 
             ElseIf Form1.MyWindow.Contains("Marks book") = True Then
                 'send key combo for ctrl+a

@@ -99,7 +99,7 @@ int GetWindowText(Window w, char *buffer, int max) {
     unsigned int n;
     char *name = NULL;
     buffer[0] = 0;
-    while (w && w != PointerRoot && !XFetchName(d, w, &name) && XQueryTree(d, w, &root, &parent, &children, &n)) {
+    while (w && !XFetchName(d, w, &name) && XQueryTree(d, w, &root, &parent, &children, &n)) {
         if (children) XFree(children);
         w = parent == root ? None : parent;
     }
