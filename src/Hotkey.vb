@@ -75,6 +75,8 @@ Public Class Hotkey
     '' Convenience method for .NET
     Public Shared Sub unregisterHotkeys(ByRef sourceForm As System.Windows.Forms.Form)
         UnregisterHotKey(sourceForm.Handle, 1)
+        UnregisterHotKey(sourceForm.Handle, 2)
+        UnregisterHotKey(sourceForm.Handle, 3)
     End Sub
 
 
