@@ -18,6 +18,7 @@ Public Class Hotkey
     Public Const WM_HOTKEY As Integer = &H312
 
 
+    <DllImport("user32.dll", SetLastError:=True, CharSet:=CharSet.Auto)> _
     Private Shared Function FindWindowEx(ByVal parentHandle As IntPtr, _
     ByVal childAfter As IntPtr, _
     ByVal lclassName As String, _
